@@ -111,6 +111,7 @@ Partial Public Class clsConnection
                 Myconnect = Myconnect + "OPTION=16427"
                 Connection2.ConnectionString = Myconnect
                 Connection2.Open()
+                Connection = True
 
             Case "4"
                 If Trim(tempPath) = "" Then
@@ -140,6 +141,7 @@ Partial Public Class clsConnection
 
                 Connection2.ConnectionString = Myconnect
                 Connection2.Open()
+                Connection = True
             Case "3"
                 Return False
         End Select
@@ -248,6 +250,7 @@ errexit:
         ' be open.
         MSSQLCon.ConnectionString = MSSQLStr
         MSSQLCon.Open()
+        Return True
     End Function
 
     Friend Shared Function TablesSchema_Query(ByVal dbName As String, ByVal Tables As String()) As String

@@ -369,7 +369,7 @@ INDEX emrdrmindex2( drm_chart, drm_ordernumber, drm_yscode, drm_type, drm_level,
     ''' Runs a statement that returns no rows. Database defaulting and switching work as in
     ''' DB_SELECT.
     ''' </summary>
-    Public Shared Sub DB_EXECUTE(ByVal tCon As MySqlConnection, ByVal SQuery As String, Optional ByVal DBNm As String = "")
+    Public Shared Function DB_EXECUTE(ByVal tCon As MySqlConnection, ByVal SQuery As String, Optional ByVal DBNm As String = "") As Boolean
         Dim myCMD As New MySqlCommand
 
         myCMD.CommandTimeout = 600
@@ -381,14 +381,15 @@ INDEX emrdrmindex2( drm_chart, drm_ordernumber, drm_yscode, drm_type, drm_level,
         If UCase(tCon.Database) <> UCase(DBNm) Then tCon.ChangeDatabase(DBNm)
 
         myCMD.CommandText = SQuery
-        ' Errors are not passed on. A failed schema step leaves its guard check unchanged, so the
-        ' step is tried again on the next run.
+        ' Errors are not passed on, only False. A failed schema step leaves its guard check
+        ' unchanged, so the step is tried again on the next run.
         Try
             myCMD.ExecuteNonQuery()
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Appends one tab-separated line to Log\&lt;year&gt;\&lt;yyyyMMdd&gt;\&lt;assembly

@@ -18,7 +18,7 @@ Partial Public Class clsConnection
 
         CheckTableStructure(dbName, tbName,
                                     create:=Sub()
-
+                                                DoTnoteCreateWorkScript(myCon, dbName, tbName, cLog)
                                             End Sub)
 
     End Sub

@@ -512,8 +512,21 @@ CREATE TABLE `{tbName}` (
 
         Dim cLog = New CommonLog(dbName)
 
-        Call CheckTableStructure(dbName, tbName, Nothing, AddressOf DoTnoteCreateWorkScript)
+        Call CheckTableStructure(dbName, tbName, Nothing, Sub() DoTnoteCreateWorkScript(myCon, dbName, tbName, cLog))
 
+    End Sub
+
+    ''' <summary>
+    ''' The create action for tnote and tnoteitem: the id column (with the log columns in a log
+    ''' database) and its primary key.
+    ''' </summary>
+    Private Sub DoTnoteCreateWorkScript(myCon As MySql.Data.MySqlClient.MySqlConnection,
+                                        dbName As String, tbName As String, cLog As CommonLog)
+        Dim stQuery As String = $"CREATE TABLE `{tbName}` ( {cLog.GetIdQuery()} {cLog.GetPkQuery(True)} ) "
+
+        If WSREC.DBEtc = "4" Then _dbEngineService.AppendEngineQuery(stQuery)
+
+        Call DB_EXECUTE(myCon, stQuery, dbName)
     End Sub
 
 End Class

@@ -1,6 +1,6 @@
 Imports System.Data.OleDb
 Imports MySql.Data.MySqlClient
-Imports cspVarSetup.clsVarSetup
+Imports pelnodexVarSetup.clsVarSetup
 Imports ConvenientLib
 
 ''' <summary>
