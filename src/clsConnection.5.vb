@@ -331,7 +331,9 @@ Partial Public Class clsConnection
         sQuery += " sys_jinchal VARCHAR(2) NOT NULL, "                                  '진단구분
         sQuery += " sys_ymd VARCHAR(8) NOT NULL, "                                      '진료일자
         sQuery += " sys_chart VARCHAR(8) NOT NULL, "                                    '차트번호
+        sQuery += " sys_yuhyung VARCHAR(2) NOT NULL, "
         sQuery += " sys_yscode VARCHAR(20) NOT NULL, "                                  '코드
+        sQuery += " sys_dup INTEGER NOT NULL, "
         sQuery += " sys_myung VARCHAR(60) DEFAULT '', "                                 '명칭
         sQuery += " sys_gmcode VARCHAR(1) DEFAULT '', "                                 '급여비급여
         sQuery += " sys_ilto DOUBLE DEFAULT 0, "                                        '1회투약량

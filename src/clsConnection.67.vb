@@ -214,6 +214,7 @@ Partial Public Class clsConnection
                 sQuery = " ALTER TABLE " & DbName & "." & tbName & " "
                 sQuery = sQuery & " ADD sinfo_lastymd VARCHAR(8) NOT NULL DEFAULT '99991231' AFTER sinfo_ymd "
                 Me.DB_EXECUTE(myCon, sQuery, DbName)
+                snBaseConv(myCon)
             End If
 
             Exit Sub

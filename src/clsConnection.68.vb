@@ -701,7 +701,7 @@ INDEX solindex04(sol_eymd, sol_symd, sol_rymd)
 
         mySql = " CREATE TABLE IF NOT EXISTS " & DbName & "." & tbName & " ( "
         mySql += " no_auto BIGINT(20) NOT NULL  AUTO_INCREMENT, "
-        mySql += " no_neauto BIGINT(20) NOT NULL DEFAULT '', "
+        mySql += " no_neauto BIGINT(20) NOT NULL DEFAULT '0', "
         mySql += " no_gubun CHAR(1) NOT NULL DEFAULT '', "
         mySql += " no_gubun2 CHAR(1) NOT NULL DEFAULT '', "
         mySql += " no_dup INT NOT NULL DEFAULT '0', "

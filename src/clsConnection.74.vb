@@ -128,6 +128,13 @@ Partial Public Class clsConnection
     ''' <param name="DbName"></param>
     ''' <param name="tbName"></param>
     Private Sub viewWjCreate(myCon As MySqlConnection, DbName As String, tbName As String)
+        If _dataTable Is Nothing Then Exit Sub
+        If _dataTable.Select(String.Format("데이터베이스 = '{0}' AND 테이블명 = '{1}'", DbName, tbName)).Length > 0 Then Exit Sub
+
+        Dim query As String = $"
+DROP VIEW IF EXISTS {tbName}; 
+CREATE VIEW {tbName} AS SELECT * FROM wj;"
+        DB_EXECUTE(myCon, query, DbName)
     End Sub
     ''' <summary>
     ''' 2012년 9월 20일 추가(청구리스트)
