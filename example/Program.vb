@@ -21,8 +21,7 @@ Module Program
         rec.DBDir = database
         conn.WSREC = rec
 
-        Dim port As String = ""
-        If Not conn.Connection("4", server, database, Port:=port) Then
+        If Not conn.Connection("4", server, database) Then
             Console.Error.WriteLine($"could not connect to {server}")
             Return 1
         End If

@@ -14,17 +14,13 @@ Public Class ConnectionTests
     Public Sub ConnectionFailsWithoutSettingsOnAPortWithNoServerAndOnAnUnknownConnector()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Directory.CreateDirectory(folder)
-        Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim freePort As Integer = CType(listener.LocalEndpoint, System.Net.IPEndPoint).Port
-        listener.Stop()
 
         ' Without SuClient.ini the stand-in gives the default, and the code falls back to 3106.
         Dim port As String = ""
         Assert.False(New syviRex.clsConnection().Connection("4", "127.0.0.1", "cs2002", Port:=port, tappPath:=folder))
         Assert.Equal("3106", port)
 
-        File.WriteAllText(Path.Combine(folder, "SuClient.ini"), "[0002]" & vbCrLf & "106=" & freePort & vbCrLf)
+        File.WriteAllText(Path.Combine(folder, "SuClient.ini"), "[0002]" & vbCrLf & "106=" & Db.FreePort() & vbCrLf)
 
         Dim cls As New syviRex.clsConnection()
         Assert.False(cls.Connection("4", "127.0.0.1", "cs2002", tappPath:=folder))

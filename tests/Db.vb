@@ -36,6 +36,14 @@ Module Db
         Return (From r As DataRow In dt.Rows Select String.Join("|", r.ItemArray)).ToArray()
     End Function
 
+    ''' <summary>A loopback port that nothing listens on.</summary>
+    Public Function FreePort() As Integer
+        Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, System.Net.IPEndPoint).Port
+        listener.Stop()
+    End Function
+
     Public Function Columns(ByVal cls As syviRex.clsConnection, ByVal database As String, ByVal table As String) As String()
         Return Rows(cls, "information_schema", $"SELECT COLUMN_NAME FROM COLUMNS WHERE TABLE_SCHEMA = '{database}' AND TABLE_NAME = '{table}' ORDER BY ORDINAL_POSITION")
     End Function

@@ -2,17 +2,10 @@ Imports System.Data.SqlClient
 Imports System.IO
 
 Public Class MSSQLConnectionTests
-    Private Shared Function FreePort() As Integer
-        Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
-        listener.Start()
-        FreePort = CType(listener.LocalEndpoint, System.Net.IPEndPoint).Port
-        listener.Stop()
-    End Function
-
     <Fact>
     Public Sub OpensOnTheStandInAndThrowsWhereNothingListens()
         Dim cls As New syviRex.clsConnection()
-        Dim port As Integer = FreePort()
+        Dim port As Integer = Db.FreePort()
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Db.ProgramDir, "sqlserver.exe") & """ " & port)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
@@ -28,6 +21,6 @@ Public Class MSSQLConnectionTests
             End Try
         End Using
 
-        Assert.ThrowsAny(Of SqlException)(Sub() cls.MSSQLConnection(New SqlConnection(), "127.0.0.1," & FreePort(), "db1", "sa", "secret"))
+        Assert.ThrowsAny(Of SqlException)(Sub() cls.MSSQLConnection(New SqlConnection(), "127.0.0.1," & Db.FreePort(), "db1", "sa", "secret"))
     End Sub
 End Class
