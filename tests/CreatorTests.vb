@@ -13,6 +13,16 @@ Public Class CreatorTests
     End Sub
 
     <Fact>
+    Public Sub UpgradeAddsMissingColumnsToATableTheCreatorNamesInMixedCase()
+        Dim cls = Db.Open()
+        Db.Fresh(cls, "cs2002")
+        Db.Create(cls, "cs2002", "kiosk")
+        Execute(cls, "cs2002", "ALTER TABLE kiosk DROP KioskVisit, DROP KioskBtemp, DROP KioskBweight, DROP KioskBtlocation, DROP KioskBwlocation, DROP KioskBwday")
+        Db.Create(cls, "cs2002", "kiosk")
+        Assert.Subset(New HashSet(Of String)(Db.Columns(cls, "cs2002", "kiosk")), New HashSet(Of String)({"KioskVisit", "KioskBwday"}))
+    End Sub
+
+    <Fact>
     Public Sub LogArgumentAndTnoteGiveTheLogLayoutOnlyInALogDatabase()
         Dim cls = Db.Open()
         Db.Fresh(cls, "cs2002", "cs2002log")

@@ -1,6 +1,6 @@
 Public Class TablesCreateTests
     Private Shared Function Made(ByVal cls As syviRex.clsConnection) As String()
-        Return Db.Rows(cls, "information_schema", "SELECT LOWER(TABLE_NAME) FROM TABLES WHERE TABLE_SCHEMA IN ('cs2002', 'emr')")
+        Return Db.Rows(cls, "information_schema", "SELECT TABLE_NAME FROM TABLES WHERE TABLE_SCHEMA IN ('cs2002', 'emr')")
     End Function
 
     <Fact>
