@@ -101,14 +101,12 @@ Partial Public Class clsConnection
                     UserDir = DoGetHostAddresses(UserDir)
                 End If
 
-                Myconnect = "DRIVER={MySQL ODBC 3.51 Driver};"
-                Myconnect = Myconnect + "SERVER=" + UserDir + ";"
+                Myconnect = "SERVER=" + UserDir + ";"
                 Myconnect = Myconnect + "PORT=" + Port + ";"
                 Myconnect = Myconnect + "UID=" + dbID + ";"
                 Myconnect = Myconnect + "PWD=" + dbPass + ";"
                 ' The database name is always lowercased before connecting.
                 Myconnect = Myconnect + "DATABASE=" + LCase(DbDir) + ";"
-                Myconnect = Myconnect + "OPTION=16427"
                 Connection2.ConnectionString = Myconnect
                 Connection2.Open()
                 Connection = True
@@ -221,7 +219,7 @@ errexit:
             dbID = "csuser"
             dbPass = "<db-password>"
 
-            Myconnect = "Provider=MySQLProv;Location=" & UserDir & ";USER ID=" & dbID & ";PASSWORD=" & dbPass & ";PORT=" & PortStr & ";"
+            Myconnect = "SERVER=" & UserDir & ";USER ID=" & dbID & ";PASSWORD=" & dbPass & ";PORT=" & PortStr & ";"
 
 
             Connection2.ConnectionString = Myconnect
