@@ -519,8 +519,8 @@ Partial Public Class clsConnection
             Exit Sub
         End If
         SelectQuery = " CREATE TABLE IF NOT EXISTS " + DbName + "." + tbName + " ( "
-        SelectQuery = SelectQuery + " gb_section VARCHAR(10) NOT NULL, "
-        SelectQuery = SelectQuery + " gb_gubun VARCHAR(2) NOT NULL, "
+        SelectQuery = SelectQuery + " gb_section VARCHAR(2) NOT NULL, "
+        SelectQuery = SelectQuery + " gb_gubun VARCHAR(10) NOT NULL, "
         SelectQuery = SelectQuery + " gb_index VARCHAR(1) NOT NULL, "
         SelectQuery = SelectQuery + " gb_group VARCHAR(10) NOT NULL, "
         SelectQuery = SelectQuery + " gb_lgroup VARCHAR(10) NOT NULL, "
