@@ -222,10 +222,10 @@ CreateTb:
             DB_EXECUTE(myCon, oderbyQuery, DbName)
         End If
 
-        If FieldTypeExist(DbName, tbName, "sk_kormyung", "VARCHAR(200)") = False Then
+        If FieldTypeExist(DbName, tbName, "sk_kormyung", "VARCHAR(255)") = False Then
             oderbyQuery = " ALTER TABLE " & tbName & " "
-            oderbyQuery += " MODIFY sk_kormyung VARCHAR(200) DEFAULT '', "
-            oderbyQuery += " MODIFY sk_engmyung VARCHAR(200) DEFAULT '' "
+            oderbyQuery += " MODIFY sk_kormyung VARCHAR(255) DEFAULT '', "
+            oderbyQuery += " MODIFY sk_engmyung VARCHAR(255) DEFAULT '' "
             DB_EXECUTE(myCon, oderbyQuery, DbName)
         End If
 
