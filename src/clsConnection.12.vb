@@ -136,7 +136,7 @@ Partial Public Class clsConnection
             If IndexExist(DbName, tbName, "emrwjindex") Then
             Else
                 QuerySet = " ALTER TABLE " & DbName & "." & tbName & " "
-                QuerySet = QuerySet & " MODIFY wj_memo TEXT "
+                QuerySet = QuerySet & " ADD INDEX emrwjindex ( wj_chart , wj_suname, wj_jumin, wj_birthday, wj_um ) "
                 DB_EXECUTE(myCon, QuerySet, DbName)
             End If
 
@@ -265,7 +265,7 @@ wj_csuname VARCHAR(50) DEFAULT '',
 wj_jumin VARCHAR(48) DEFAULT '', 
 wj_tel VARCHAR(15) DEFAULT '', 
 wj_post VARCHAR(6) DEFAULT '', 
-wj_bunji VARCHAR(50) DEFAULT '', 
+wj_bunji VARCHAR(255) DEFAULT '', 
 wj_gongje VARCHAR(15) DEFAULT '', 
 wj_fymd VARCHAR(8) DEFAULT '', 
 wj_lymd VARCHAR(8) DEFAULT '', 
@@ -334,6 +334,13 @@ INDEX emrwjlogindex02 ( wj_chart, wj_logauto )
             If FieldTypeExist(DbName, tbName, "wj_memo", "TEXT") = False Then
                 QuerySet = " ALTER TABLE " & DbName & "." & tbName & " "
                 QuerySet = QuerySet & " MODIFY wj_memo  TEXT "
+
+                DB_EXECUTE(myCon, QuerySet, DbName)
+            End If
+
+            If FieldTypeExist(DbName, tbName, "wj_bunji", "VARCHAR(255)") = False Then
+                QuerySet = " ALTER TABLE " & DbName & "." & tbName & " "
+                QuerySet = QuerySet & " MODIFY wj_bunji VARCHAR(255) DEFAULT '' "
 
                 DB_EXECUTE(myCon, QuerySet, DbName)
             End If
@@ -438,7 +445,7 @@ INDEX emrwjlogindex02 ( wj_chart, wj_logauto )
             QuerySet = QuerySet & " bh_saupkiho VARCHAR(11) DEFAULT '', "
             QuerySet = QuerySet & " bh_kwange VARCHAR(2) DEFAULT '', "
             QuerySet = QuerySet & " bh_piboname VARCHAR(50) DEFAULT '', "
-            QuerySet = QuerySet & " bh_pibojumin VARCHAR(13) DEFAULT '', "
+            QuerySet = QuerySet & " bh_pibojumin VARCHAR(48) DEFAULT '', "
             QuerySet = QuerySet & " bh_jungno VARCHAR(16) DEFAULT '', "
             QuerySet = QuerySet & " bh_jongbl VARCHAR(2) DEFAULT '', "
             QuerySet = QuerySet & " bh_upchemyung VARCHAR(50) DEFAULT '', "
@@ -483,8 +490,8 @@ INDEX emrwjlogindex02 ( wj_chart, wj_logauto )
                 DB_EXECUTE(myCon, QuerySet, DbName)
             End If
 
-            ' Only this upgrade path widens bh_pibojumin to 48 NOT NULL. A table made by the
-            ' CREATE above already has bh_enctype, so it keeps VARCHAR(13).
+            ' This upgrade path widens bh_pibojumin to 48 NOT NULL. A table made by the
+            ' CREATE above already has bh_enctype and a 48-character bh_pibojumin.
             If FieldExist(DbName, tbName, "bh_enctype") = False Then
                 QuerySet = " ALTER TABLE " & tbName & " "
                 QuerySet = QuerySet & " ADD bh_enctype VARCHAR(1) DEFAULT 'Y', "
@@ -547,7 +554,7 @@ INDEX emrwjlogindex02 ( wj_chart, wj_logauto )
             QuerySet = QuerySet & " bh_saupkiho VARCHAR(11) DEFAULT '', "
             QuerySet = QuerySet & " bh_kwange VARCHAR(2) DEFAULT '', "
             QuerySet = QuerySet & " bh_piboname VARCHAR(50) DEFAULT '', "
-            QuerySet = QuerySet & " bh_pibojumin VARCHAR(13) DEFAULT '', "
+            QuerySet = QuerySet & " bh_pibojumin VARCHAR(48) DEFAULT '', "
             QuerySet = QuerySet & " bh_jungno VARCHAR(16) DEFAULT '', "
             QuerySet = QuerySet & " bh_jongbl VARCHAR(2) DEFAULT '', "
             QuerySet = QuerySet & " bh_upchemyung VARCHAR(50) DEFAULT '', "
