@@ -101,8 +101,7 @@ Partial Public Class clsConnection
             DB_EXECUTE(myCon, SQL, DbName)
         Else
             ' The ch_etc2 type acts as the marker for this whole step. It widens both ch_etc2
-            ' and ch_etc4 and drops the two old indexes together, so all of it runs or none of
-            ' it does.
+            ' and ch_etc4 and drops each of the two old indexes that is present.
             If FieldTypeExist(DbName, tbName, "ch_etc2", "VARCHAR(5)") = False Then
                 SQL = " ALTER TABLE " & DbName & "." & tbName & " "
                 SQL = SQL & " MODIFY ch_etc2 VARCHAR(5) DEFAULT '0', "
@@ -470,7 +469,7 @@ Partial Public Class clsConnection
             SQL = SQL & " it_etc5 VARCHAR(50) DEFAULT '', "
             SQL = SQL & " it_ing VARCHAR(1) DEFAULT '0', "
             SQL = SQL & " it_np VARCHAR(1) DEFAULT '0', "
-            SQL = SQL & " it_group VARCHAR(2) DEFAULT '', "
+            SQL = SQL & " it_group VARCHAR(10) DEFAULT '', "
             SQL = SQL & " it_sanggubun VARCHAR(1) DEFAULT '0', "
             SQL = SQL & " it_sangkumak DOUBLE DEFAULT 0, "
             SQL = SQL & " it_etc6 VARCHAR(255) DEFAULT '', "
@@ -593,8 +592,8 @@ Partial Public Class clsConnection
                 DB_EXECUTE(myCon, SQL, DbName)
             End If
 
-            ' CREATE makes it_group VARCHAR(2). A freshly created table therefore keeps that
-            ' width until a later call finds it in the catalog and widens it to 10 here.
+            ' CREATE makes it_group VARCHAR(10). An older table with a narrower it_group is
+            ' widened to 10 here.
             If FieldTypeExist(DbName, tbName, "it_group", "VARCHAR(10)") = False Then
                 SQL = " ALTER TABLE " & DbName & "." & tbName & " "
                 SQL = SQL & " MODIFY it_group VARCHAR(10) DEFAULT '' "
