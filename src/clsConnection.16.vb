@@ -98,7 +98,7 @@ Partial Public Class clsConnection
         SQL = SQL & " sn_bscode VARCHAR(13) DEFAULT '', "
         SQL = SQL & " sn_jongbl VARCHAR(1) DEFAULT '', "
         SQL = SQL & " sn_pymd VARCHAR(8) DEFAULT '', "
-        SQL = SQL & " sn_saupno VARCHAR(10) DEFAULT '', "
+        SQL = SQL & " sn_saupno VARCHAR(20) DEFAULT '', "
         SQL = SQL & " sn_sangho VARCHAR(60) DEFAULT '', "
         SQL = SQL & " sn_daepyo VARCHAR(20) DEFAULT '', "
         SQL = SQL & " sn_juso VARCHAR(100) DEFAULT '', "
