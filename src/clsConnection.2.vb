@@ -191,10 +191,10 @@ Partial Public Class clsConnection
             Qry = Qry + " ADD sk_agemin VARCHAR(3) DEFAULT '' "
             DB_EXECUTE(myCon, Qry, DbName)
          End If
-         If Not FieldTypeExist(DbName, tbName, "sk_kormyung", "VARCHAR(200)") Then
+         If Not FieldTypeExist(DbName, tbName, "sk_kormyung", "VARCHAR(255)") Then
             Qry = " ALTER TABLE " + tbName + " "
-            Qry = Qry + " MODIFY sk_kormyung VARCHAR(200) DEFAULT '', "
-            Qry = Qry + " MODIFY sk_engmyung VARCHAR(200) DEFAULT '' "
+            Qry = Qry + " MODIFY sk_kormyung VARCHAR(255) DEFAULT '', "
+            Qry = Qry + " MODIFY sk_engmyung VARCHAR(255) DEFAULT '' "
             DB_EXECUTE(myCon, Qry, DbName)
          End If
          ' sk_notmain marks the group; sk_etc4 to sk_etc6 are added only together with it.
