@@ -111,7 +111,7 @@ Partial Public Class clsConnection
         Sql = Sql & " request_num VARCHAR(10) NOT NULL, "
         Sql = Sql & " request_chartnum VARCHAR(8) DEFAULT '', "
         Sql = Sql & " request_suname VARCHAR(50) DEFAULT '', "
-        Sql = Sql & " request_sujumin VARCHAR(13) DEFAULT '', "
+        Sql = Sql & " request_sujumin VARCHAR(48) DEFAULT '', "
         Sql = Sql & " request_sutel VARCHAR(15) DEFAULT '', "
         Sql = Sql & " request_supost VARCHAR(6) DEFAULT '', "
         Sql = Sql & " request_subunji VARCHAR(100) DEFAULT '', "
@@ -136,6 +136,7 @@ Partial Public Class clsConnection
         Sql = Sql & " request_code9 VARCHAR(10) DEFAULT '', "
         Sql = Sql & " request_code10 VARCHAR(10) DEFAULT '', "
         Sql = Sql & " request_check VARCHAR(1) DEFAULT '', "
+        Sql = Sql & " request_enctype VARCHAR(1) DEFAULT 'Y', "
         Sql = Sql & " PRIMARY KEY(request_num), "
         Sql = Sql & " INDEX name(request_num,request_chartnum)) "
 
@@ -175,7 +176,7 @@ Partial Public Class clsConnection
         Sql = Sql & " born_chartnum VARCHAR(8) DEFAULT '', "            '차트번호 
         Sql = Sql & " born_saupkiho VARCHAR(2) DEFAULT '', "            '사업장-기호 
         Sql = Sql & " born_mothername VARCHAR(50) DEFAULT '', "            '모-성명 
-        Sql = Sql & " born_motherjumin VARCHAR(13) DEFAULT '', "            '모-주민등록번호 
+        Sql = Sql & " born_motherjumin VARCHAR(48) DEFAULT '', "            '모-주민등록번호 
         Sql = Sql & " born_motherborn VARCHAR(8) DEFAULT '', "            '모-출산예정일 
         Sql = Sql & " born_motherpost VARCHAR(6) DEFAULT '', "            '모-우편번호 
         Sql = Sql & " born_motherjikup VARCHAR(20) DEFAULT '', "            '모-직업 
@@ -339,7 +340,7 @@ Partial Public Class clsConnection
         Sql = Sql & " jnbyongsa_ymd VARCHAR(8) DEFAULT '', "            '발행일자 
         Sql = Sql & " jnbyongsa_saupkiho VARCHAR(2) DEFAULT '', "            '사업장-기호 
         Sql = Sql & " jnbyongsa_suname VARCHAR(50) DEFAULT '', "            '환자-성명 
-        Sql = Sql & " jnbyongsa_sujumin VARCHAR(13) DEFAULT '', "            '환자-주민등록번호 
+        Sql = Sql & " jnbyongsa_sujumin VARCHAR(48) DEFAULT '', "            '환자-주민등록번호 
         Sql = Sql & " jnbyongsa_sutel VARCHAR(15) DEFAULT '', "            '환자-전화번호 
         Sql = Sql & " jnbyongsa_supost VARCHAR(6) DEFAULT '', "            '환자-주소-우편번호 
         Sql = Sql & " jnbyongsa_subunji VARCHAR(100) DEFAULT '', "            '환자-주소-주소 
@@ -432,7 +433,7 @@ Partial Public Class clsConnection
         Sql = Sql & " jnwhakin_ymd VARCHAR(8) DEFAULT '', "           '발행일자 
         Sql = Sql & " jnwhakin_saupkiho VARCHAR(2) DEFAULT '', "           '사업장-기호
         Sql = Sql & " jnwhakin_suname VARCHAR(50) DEFAULT '', "           '환자-성명 
-        Sql = Sql & " jnwhakin_sujumin VARCHAR(13) DEFAULT '', "           '환자-주민등록번호 
+        Sql = Sql & " jnwhakin_sujumin VARCHAR(48) DEFAULT '', "           '환자-주민등록번호 
         Sql = Sql & " jnwhakin_sutel VARCHAR(15) DEFAULT '', "           '환자-전화번호 
         Sql = Sql & " jnwhakin_supost VARCHAR(6) DEFAULT '', "           '환자-주소-우편번호 
         Sql = Sql & " jnwhakin_subunji VARCHAR(100) DEFAULT '', "           '환자-주소-주소 
