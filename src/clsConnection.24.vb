@@ -308,7 +308,7 @@ Partial Public Class clsConnection
             ' auto-increment column becomes the key in one statement.
             If isAutoIncrementField(DbName, tbName, "me_auto") = False Then
                 Sql = " 
-        ALTER TABLE me
+        ALTER TABLE " & tbName & "
         DROP PRIMARY KEY,
         ADD me_auto DOUBLE NOT NULL AUTO_INCREMENT FIRST,
         ADD PRIMARY KEY ( me_auto ),
