@@ -101,6 +101,11 @@ Partial Public Class clsConnection
         If _dataTable.Select(String.Format("데이터베이스 = '{0}' AND 테이블명 = '{1}'", DbName, tbName)).Length = 0 Then
 
         Else
+            If Not FieldTypeExist(DbName, tbName, "ns_jumin", "VARCHAR(48)") Then
+                strSql = " ALTER TABLE " & DbName & "." & tbName & " "
+                strSql = strSql & " MODIFY ns_jumin VARCHAR(48) DEFAULT '' "
+                DB_EXECUTE(myCon, strSql, DbName)
+            End If
             Exit Sub
 
         End If
@@ -122,8 +127,8 @@ Partial Public Class clsConnection
         strSql = strSql & " ns_bscode VARCHAR(9) DEFAULT '', "
         strSql = strSql & " ns_jinchal VARCHAR(2) DEFAULT '', "
         strSql = strSql & " ns_suname VARCHAR(50) DEFAULT '', "
-        ' Unlike the notes table, where ns_jumin holds 48 characters, this column holds 13.
-        strSql = strSql & " ns_jumin VARCHAR(13) DEFAULT '', "
+        ' As in the notes table, ns_jumin holds 48 characters.
+        strSql = strSql & " ns_jumin VARCHAR(48) DEFAULT '', "
         strSql = strSql & " ns_nurse VARCHAR(10) DEFAULT '', "
         strSql = strSql & " ns_weymd VARCHAR(8) DEFAULT '', "
         strSql = strSql & " ns_neyong1 TEXT, "
