@@ -153,6 +153,7 @@ Partial Public Class clsConnection
         strSQL &= " gn_etc7 VARCHAR(255) DEFAULT '', "
         strSQL &= " gn_etc8 VARCHAR(255) DEFAULT '', "
         strSQL &= " gn_mdanga DOUBLE DEFAULT 0, "
+        strSQL &= " gn_cdanga DOUBLE DEFAULT 0, "
         strSQL &= " gn_drugmargin DOUBLE DEFAULT 0, "
         strSQL &= " gn_drgindex VARCHAR(1) NOT NULL DEFAULT '0', "
         strSQL &= " gn_drgnotitem VARCHAR(1) NOT NULL DEFAULT '0', "
