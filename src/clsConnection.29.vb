@@ -341,6 +341,8 @@ Partial Public Class clsConnection
 
             End If
 
+            Exit Sub
+
 
         End If
 
