@@ -65,7 +65,7 @@ Partial Public Class clsConnection
 
             DB_EXECUTE(myCon, hQuery, DbName)
         Else
-            If Not FieldTypeExist(DbName, tbName, "jk_kormyung", "VARCHAR(200)") Then
+            If Not FieldTypeExist(DbName, tbName, "jk_kormyung", "VARCHAR(200)") AndAlso Not FieldTypeExist(DbName, tbName, "jk_kormyung", "VARCHAR(255)") Then
                 hQuery = " ALTER TABLE " & tbName & " "
                 hQuery = hQuery & " MODIFY jk_kormyung VARCHAR(200) DEFAULT '' "
                 DB_EXECUTE(myCon, hQuery, DbName)
