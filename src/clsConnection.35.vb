@@ -18,7 +18,7 @@ Partial Public Class clsConnection
 
                 sQuery += " MODIFY cap_yuhyung VARCHAR(2), "
                 sQuery += " MODIFY cap_gubun VARCHAR(1), "
-                sQuery += " MODIFY ca_no INT(11), "
+                sQuery += " MODIFY cap_no INT(11), "
 
                 ' Adding an AUTO_INCREMENT column numbers the existing rows in sequence. A table
                 ' holding 3 rows gets cap_auto 1, 2 and 3, and the next insert gets 4. MySQL
@@ -514,7 +514,7 @@ Partial Public Class clsConnection
                 ' Existing rows take cj_yanghan = 'Y' and cj_dc = '0' from the defaults, and both
                 ' columns are in the new key.
                 sQuery += " ADD cj_yanghan VARCHAR(1) NOT NULL DEFAULT 'Y' FIRST, "
-                sQuery += " ADD cj_dc VARCHAR(1) NOT NULL DEFAULT '0' AFTER cj_user, "
+                sQuery += " ADD cj_dc VARCHAR(1) NOT NULL DEFAULT '0' AFTER " & If(FieldExist(DbName, tbName, "cj_user"), "cj_user", "cj_kumak") & ", "
                 sQuery += " ADD cj_inuser VARCHAR(20) DEFAULT '' AFTER cj_dc, "
                 sQuery += " ADD cj_upuser VARCHAR(20) DEFAULT '' AFTER cj_inuser, "
                 sQuery += " ADD cj_dcuser VARCHAR(20) DEFAULT '' AFTER cj_upuser, "
