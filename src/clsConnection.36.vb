@@ -27,8 +27,9 @@ Partial Public Class clsConnection
                 zSql = " ALTER TABLE " & DbName & "." & tbName & " "
                 ' The old key is dropped and the new one added in the same statement, so the table
                 ' never lacks a key in between. Every existing row gets 'Y' for kj_yanghan, so the
-                ' new key stays unique as long as the other four key columns were.
-                zSql &= " DROP PRIMARY KEY, "
+                ' new key stays unique as long as the other four key columns were. The log variant
+                ' has no primary key, so it gets neither step.
+                If Log = False Then zSql &= " DROP PRIMARY KEY, "
                 zSql &= " ADD kj_yanghan VARCHAR(1) NOT NULL DEFAULT 'Y' FIRST, "
                 ' Each AFTER names a column added by the clause before it, so these clauses must
                 ' stay in this order. kj_chamgo must already exist.
@@ -38,8 +39,8 @@ Partial Public Class clsConnection
                 zSql &= " ADD kj_dcuser VARCHAR(20) DEFAULT '' AFTER kj_upuser, "
                 zSql &= " ADD kj_indate VARCHAR(20) DEFAULT '' AFTER kj_dcuser, "
                 zSql &= " ADD kj_update VARCHAR(20) DEFAULT '' AFTER kj_indate, "
-                zSql &= " ADD kj_dcdate VARCHAR(20) DEFAULT '' AFTER kj_update, "
-                zSql &= " ADD PRIMARY KEY ( kj_yanghan, kj_ymd, kj_num, kj_gmgubun, kj_gmcode ) "
+                zSql &= " ADD kj_dcdate VARCHAR(20) DEFAULT '' AFTER kj_update "
+                If Log = False Then zSql &= ", ADD PRIMARY KEY ( kj_yanghan, kj_ymd, kj_num, kj_gmgubun, kj_gmcode ) "
 
                 DB_EXECUTE(myCon, zSql, DbName)
             End If
@@ -222,11 +223,11 @@ Partial Public Class clsConnection
             ' and the add are in one statement.
             If PrimaryKeyExist(DbName, tbName, {"dd_saup", "dd_weibgu", "dd_chart", "dd_yuhyung", "dd_jinchal", "dd_ymd", "dd_ibymd", "dd_dup"}) = False Then
 
-                zSql = " ALTER TABLE " & tbName
+                zSql = " ALTER TABLE " & DbName & "." & tbName
                 zSql &= " DROP PRIMARY KEY, "
                 zSql &= " ADD PRIMARY KEY(dd_saup, dd_weibgu, dd_chart, dd_yuhyung, dd_jinchal, dd_ymd, dd_ibymd, dd_dup)"
 
-                DB_EXECUTE(myCon, zSql, WSREC.DBDir)
+                DB_EXECUTE(myCon, zSql, DbName)
 
             End If
 
