@@ -280,8 +280,8 @@ jr_etc30 VARCHAR(50) NOT NULL,"
              CREATE TABLE IF NOT EXISTS {DbNAme}.{tbName} (  
              {logInfo.GetField_NonText}        
              jc_jrauto DOUBLE NOT NULL,
-             jc_saup CHAR(1) NOT NULL,
-             jc_weibgu CHAR(2) NOT NULL,
+             jc_saup CHAR(2) NOT NULL,
+             jc_weibgu CHAR(1) NOT NULL,
              jc_chart VARCHAR(8) NOT NULL,
              jc_yuhyung CHAR(2) NOT NULL,
              jc_jinchal CHAR(2) NOT NULL,
@@ -291,7 +291,7 @@ jr_etc30 VARCHAR(50) NOT NULL,"
              jc_chgubun CHAR(1) DEFAULT '',
              jc_spgubun CHAR(1) DEFAULT '',
              jc_spcode VARCHAR(8) DEFAULT '',
-             jc_yscode VARCHAR(8) DEFAULT '',
+             jc_yscode VARCHAR(20) DEFAULT '',
              jc_jydup VARCHAR(8) DEFAULT '',
              jc_chamgo TEXT,
              jc_username VARCHAR(20) DEFAULT '',
