@@ -156,7 +156,7 @@ Partial Public Class clsConnection
             ' One ALTER drops all the obsolete columns, so it runs only while jy_ordernumber
             ' remains. If any listed column is already gone, MySQL rejects the whole statement.
             If FieldExist(DbName, tbName, "jy_ordernumber") Then
-                sQry = " alter table jinryo01.jyreduce
+                sQry = " alter table " & DbName & "." & tbName & "
 drop column jy_ordernumber,
 drop column jy_durnumber,
 drop column jy_etc16,
