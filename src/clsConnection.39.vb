@@ -475,8 +475,7 @@ Partial Public Class clsConnection
             Exit Sub
         End If
 
-        ' A table created here keys on kb_dd and has no kb_jrauto in its key. That is unlike a
-        ' table upgraded above.
+        ' A table created here keys on the same columns as a table upgraded above.
         SQL = " CREATE TABLE IF NOT EXISTS " & DbName & "." & tbName & " ( "
 
         SQL = SQL & " kb_jrauto DOUBLE NOT NULL, "
@@ -499,7 +498,7 @@ Partial Public Class clsConnection
         SQL = SQL & " kb_etc4 VARCHAR(255) DEFAULT '', "
         SQL = SQL & " kb_etc5 VARCHAR(255) DEFAULT '', "
 
-        SQL = SQL & " PRIMARY KEY (kb_saup, kb_weibgu, kb_chart, kb_yuhyung, kb_jinchal, kb_dd, kb_gyobu), "
+        SQL = SQL & " PRIMARY KEY ( kb_jrauto, kb_saup, kb_weibgu, kb_chart, kb_yuhyung, kb_jinchal, kb_ymd, kb_gyobu ), "
         SQL = SQL & " INDEX emrkbindex ( kb_ymd )) "
 
         If WSREC.DBEtc = "4" Then _dbEngineService.AppendEngineQuery(SQL)
