@@ -288,7 +288,7 @@ Partial Public Class clsConnection
                 ' This must follow the ALTER, which has just created ad_index as '00' on every
                 ' row. LENGTH counts bytes: ad_bscode '01' copies to ad_index '01', while a
                 ' 9-character code keeps '00'.
-                sSql = " UPDATE addorder SET "
+                sSql = " UPDATE " + DbName + "." + tbName + " SET "
                 sSql = sSql + " ad_index = ad_bscode "
                 sSql = sSql + " WHERE LENGTH(ad_bscode) = 2 "
                 DB_EXECUTE(myCon, sSql, DbName)
@@ -296,8 +296,8 @@ Partial Public Class clsConnection
 
             ' adindex01 marks both adindex01 and adindex02, which are added together.
             If Not IndexExist(DbName, tbName, "adindex01") Then
-                sSql = "
-                ALTER table addorder
+                sSql = $"
+                ALTER table {tbName}
                 ADD INDEX adindex01(ad_ymd, ad_chart, ad_index),
                 ADD INDEX adindex02(ad_indate, ad_chart, ad_index)"
                 DB_EXECUTE(myCon, sSql, DbName)
