@@ -586,18 +586,17 @@ Partial Public Class clsConnection
         ' yields "log" and True, while "TB_LOG" yields "LOG" and False.
         Dim iCreateLog As Boolean = (Right(tbName, 3) = "log")
 
-        '환경이력 추가 20220526
-        If Not FieldExist(DbName, tbName, "tb_chk") Then
-            qry = String.Format("ALTER TABLE {0}.{1}
-             ADD COLUMN tb_chk VARCHAR(1) NOT NULL DEFAULT '0' AFTER tb_myung", DbName, tbName)
-            DB_EXECUTE(myCon, qry, DbName)
-        End If
-
         If _dataTable Is Nothing Then Exit Sub
         Dim _r() As DataRow = _dataTable.Select(String.Format("데이터베이스 = '{0}' AND 테이블명 = '{1}'", DbName, tbName))
 
         If _r.Length = 0 Then
         Else '있으면
+            '환경이력 추가 20220526
+            If Not FieldExist(DbName, tbName, "tb_chk") Then
+                qry = String.Format("ALTER TABLE {0}.{1}
+             ADD COLUMN tb_chk VARCHAR(1) NOT NULL DEFAULT '0' AFTER tb_myung", DbName, tbName)
+                DB_EXECUTE(myCon, qry, DbName)
+            End If
             Exit Sub
         End If
 
