@@ -132,6 +132,7 @@ Partial Public Class clsConnection
         sQuery += " em_emumapbs_b CHAR(3) DEFAULT '', "                                                     ' 응급실 응급의료기관 적용 진료권역 외상(음압격리병상) 전일 증감
         sQuery += " em_emilbanbs  CHAR(3) DEFAULT '', "                                                     ' 응급실 응급의료기관 적용 진료권역외상(일반) 
         sQuery += " em_emilbanbs_b  CHAR(3) DEFAULT '', "                                                   ' 응급실 응급의료기관 적용 진료권역외상(일반) 전일 증감
+        sQuery += " em_eronlybs  CHAR(3) DEFAULT '', "                                                      ' 응급실 특정진료권역 외상소생실진료
         sQuery += " em_opbs VARCHAR(3) DEFAULT '', "
         sQuery += " em_opbs_b VARCHAR(3) DEFAULT '', "
         sQuery += " em_tronlybs  CHAR(3) DEFAULT '', "                                                      ' 특정진료권역 외상전문진료권
