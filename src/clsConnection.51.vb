@@ -518,9 +518,9 @@ Partial Public Class clsConnection
         szSqls = szSqls & " ur_jinchal VARCHAR(2) DEFAULT '', "
         szSqls = szSqls & " ur_bokiho VARCHAR(8) DEFAULT '', "
         szSqls = szSqls & " ur_hostname VARCHAR(10) DEFAULT '', "
-        ' Fresh tables declare ur_hostjumin as VARCHAR(13). Only the upgrade branch widens it to
-        ' 48, so its width depends on which path built the table.
-        szSqls = szSqls & " ur_hostjumin VARCHAR(13) DEFAULT '', "    '// 피 보험자 정보
+        ' Fresh tables declare ur_hostjumin as VARCHAR(48), the same width the upgrade branch
+        ' gives it, so its width does not depend on which path built the table.
+        szSqls = szSqls & " ur_hostjumin VARCHAR(48) DEFAULT '', "    '// 피 보험자 정보
         szSqls = szSqls & " ur_suname VARCHAR(50) DEFAULT '', "
         szSqls = szSqls & " ur_jumin VARCHAR(48) DEFAULT '', "      '// 환자
         szSqls = szSqls & " ur_juso VARCHAR(255) DEFAULT '', "      '// 주소
