@@ -469,7 +469,7 @@ Partial Public Class clsConnection
     mySql = mySql & " Eng_ymd VARCHAR(8) DEFAULT '', "
     mySql = mySql & " Eng_saupkiho VARCHAR(2) DEFAULT '', "
     mySql = mySql & " Eng_suname VARCHAR(50) DEFAULT '', "
-    mySql = mySql & " Eng_sujumin VARCHAR(13) DEFAULT '', "
+    mySql = mySql & " Eng_sujumin VARCHAR(48) DEFAULT '', "
     mySql = mySql & " Eng_sutel VARCHAR(15) DEFAULT '', "
     mySql = mySql & " Eng_supost VARCHAR(6) DEFAULT '', "
     mySql = mySql & " Eng_subunji VARCHAR(100) DEFAULT '', "
