@@ -468,9 +468,9 @@ Partial Public Class clsConnection
         strSql += " ca_authnum VARCHAR(15) NOT NULL, "
         strSql += " ca_vat DOUBLE, "
         strSql += " ca_svckumak DOUBLE, "
-        ' Fresh log tables keep the narrow widths 40, 4 and 40 for cardno, endterm and trackdata.
-        strSql += " ca_cardno VARCHAR(40), "
-        strSql += " ca_endterm VARCHAR(4), "
+        ' Fresh log tables get the widths 96, 48 and 96 for cardno, endterm and trackdata.
+        strSql += " ca_cardno VARCHAR(96), "
+        strSql += " ca_endterm VARCHAR(48), "
         strSql += " ca_halbu VARCHAR(2), "
         strSql += " ca_membernum VARCHAR(20), "
         strSql += " ca_ddcflag VARCHAR(1), "
@@ -505,7 +505,7 @@ Partial Public Class clsConnection
         strSql += " ca_customname VARCHAR(20) DEFAULT '', "
         strSql += " ca_msg2 VARCHAR(50) DEFAULT '', "
         strSql += " ca_junmun VARCHAR(3) DEFAULT '', "
-        strSql += " ca_trackdata VARCHAR(40) DEFAULT '', "
+        strSql += " ca_trackdata VARCHAR(96) DEFAULT '', "
         strSql += " ca_gift VARCHAR(40) DEFAULT '',  "
         strSql += " ca_sysdate VARCHAR(14) DEFAULT '', "
         strSql += " ca_comname VARCHAR(50) DEFAULT '', "
