@@ -235,7 +235,7 @@ Partial Public Class clsConnection
         Else
             If FieldExist(DbName, tbName, "iol_center") = False Then
                 strSQL = " ALTER TABLE " & DbName & "." & tbName & " "
-                strSQL = strSQL & " DROP INDEX emrioindex1, "
+                strSQL = strSQL & " DROP INDEX emriolindex1, "
                 ' Adding iol_centername first and iol_center second, both after iol_lymd, yields
                 ' iol_lymd, iol_center, iol_centername, as in CREATE. Existing rows get the empty
                 ' string in both NOT NULL columns.
