@@ -460,7 +460,7 @@ Partial Public Class clsConnection
             SQL += " io_batch VARCHAR(1) NOT NULL DEFAULT '0', "
             SQL += " io_batchtime VARCHAR(20) NOT NULL, "
 
-            SQL += " io_in_index VARCHAR(1) NOT NULL DEFAULT 'O', "
+            SQL += " io_in_index VARCHAR(1) NOT NULL DEFAULT '0', "
             SQL += " io_in_dietg DOUBLE NOT NULL, "
             '20220902
             SQL += " io_in_dietcc DOUBLE NOT NULL, "
