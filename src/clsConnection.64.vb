@@ -430,7 +430,7 @@ Partial Public Class clsConnection
                         qry = qry & " ADD ol_cancel VARCHAR(1) NOT NULL DEFAULT '0' AFTER ol_tel "
                         Call DB_EXECUTE(myCon, qry, DbName)
                     End If
-                    If Not FieldTypeExist(DbName, tbName, "ol_testcd", "VARCHAR(21)") Then
+                    If FieldExist(DbName, tbName, "ol_lano") = False Then
                         qry = $"
                 ALTER TABLE {tbName}
                 ADD COLUMN ol_lano BIGINT NOT NULL AFTER ol_no,
