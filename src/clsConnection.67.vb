@@ -132,11 +132,11 @@ Partial Public Class clsConnection
 
         Dim s_in6 As String = ""
 
-        ' The pass depends on this order: within a chart and itauto, rows must come newest
-        ' sinfo_ymd first. sinfo_ibymd is part of the key but not of the ORDER BY. A key change
+        ' The pass depends on this order: within a chart, itauto and ibymd, rows must come newest
+        ' sinfo_ymd first. sinfo_ibymd is part of the key and of the ORDER BY. A key change
         ' starts a new run, even if it returns to a key seen earlier.
         sQuery = "SELECT * FROM snbaseinfo "
-        sQuery = sQuery & " ORDER BY sinfo_chart, sinfo_itauto, sinfo_ymd DESC "
+        sQuery = sQuery & " ORDER BY sinfo_chart, sinfo_itauto, sinfo_ibymd, sinfo_ymd DESC "
 
         _dT = Me.DB_SELECT(myCon, sQuery, "cs2002")
 
