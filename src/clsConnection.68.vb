@@ -127,7 +127,8 @@ PRIMARY KEY ( sol_auto ),
 INDEX solindex1(sol_index), 
 INDEX solindex2(sol_itauto), 
 INDEX solindex01(sol_chart, sol_ibymd, sol_symd),
-INDEX solindex02(sol_symd, sol_eymd, sol_rymd),
+INDEX solindex02(sol_ibymd),
+INDEX solindex03(sol_symd, sol_eymd, sol_rymd),
 INDEX solindex04(sol_eymd, sol_symd, sol_rymd)
 ) "
 
