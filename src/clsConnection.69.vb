@@ -432,8 +432,8 @@ Partial Public Class clsConnection
                     sSqlchk1 = " SELECT auth_user, auth_auth FROM authnew INNER JOIN ceruserauth ON auth_user = cua_id
                                    WHERE auth_promyung = '제증명' 
                                    AND auth_auth = '1' 
-                                   GROUP BY auth_user
-                                   ORDER BY auth_user, cua_form "
+                                   GROUP BY auth_user, auth_auth
+                                   ORDER BY auth_user "
                     Dim drAuth As DataTable = DB_SELECT(myCon, sSqlchk1, DbName)
                     If drAuth.Rows.Count > 0 Then
                         For Each dr As DataRow In drAuth.Rows
