@@ -232,12 +232,16 @@ ADD PRIMARY KEY(auth_auto) "
             If FieldExist(DbName, tbName, "auth_procode") = False Then
                 'auth_procode 추가
                 msg = $" ALTER TABLE {DbName}.{tbName} "
-                ' The rebuilt key names auth_proseq and auth_promyung, so both columns have to
-                ' exist when this statement runs. MySQL column names are case-insensitive, so
-                ' auth_proseq and auth_proSeq are the same column.
-                msg += " ADD COLUMN auth_procode VARCHAR(15) NOT NULL AFTER auth_user,
+                ' The rebuilt key names auth_proseq and auth_promyung, so the key is rebuilt here
+                ' only when auth_proseq already exists; otherwise the auth_proSeq step below
+                ' rebuilds it. MySQL column names are case-insensitive, so auth_proseq and
+                ' auth_proSeq are the same column.
+                msg += " ADD COLUMN auth_procode VARCHAR(15) NOT NULL AFTER auth_user"
+                If FieldExist(DbName, tbName, "auth_proSeq") Then
+                    msg += ",
                DROP PRIMARY KEY,
                ADD PRIMARY KEY ( auth_index, auth_user, auth_procode, auth_proseq, auth_promyung )"
+                End If
                 DB_EXECUTE(myCon, msg, DbName)
             End If
 
