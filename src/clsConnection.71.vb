@@ -338,6 +338,7 @@ Partial Public Class clsConnection
             If Not FieldExist(DbName, tbName, "cal_form") Then
                 strSql = " ALTER TABLE " & tbName & " "
                 strSql += " ADD cal_form VARCHAR(2) NOT NULL AFTER cal_ymd "
+                DB_EXECUTE(myCon, strSql, DbName)
             End If
             Exit Sub
         End If
@@ -498,6 +499,7 @@ Partial Public Class clsConnection
         strSql += " C_ERROR_CONT TEXT, "
         strSql += " C_INSERTED VARCHAR(14) NOT NULL, "
         strSql += " C_UPDATED VARCHAR(14) NOT NULL, "
+        strSql += " C_READ_CONN TEXT, "
         strSql += " PRIMARY KEY ( C_HIE_QUEUE_NO ), "
         strSql += " INDEX IDX1_HIE_QUEUE (C_TR_YN), "
         strSql += " INDEX IDX2_HIE_QUEUE (C_MPI), "
