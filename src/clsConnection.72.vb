@@ -116,6 +116,8 @@ Partial Public Class clsConnection
         If _dataTable Is Nothing Then Exit Sub
 
         If _dataTable.Select(String.Format("데이터베이스 = '{0}' AND 테이블명 = '{1}'", DbName, tbName)).Length = 0 Then
+        Else
+            Exit Sub
         End If
         sQuery = " CREATE TABLE " & tbName & " ( "
         sQuery &= " C_HIE_UP_NO BIGINT NOT NULL AUTO_INCREMENT, "
@@ -149,6 +151,8 @@ Partial Public Class clsConnection
         If _dataTable Is Nothing Then Exit Sub
 
         If _dataTable.Select(String.Format("데이터베이스 = '{0}' AND 테이블명 = '{1}'", DbName, tbName)).Length = 0 Then
+        Else
+            Exit Sub
         End If
         sQuery = " CREATE TABLE " & tbName & " ( "
         sQuery &= " C_HIE_DN_NO BIGINT NOT NULL AUTO_INCREMENT, "
