@@ -181,8 +181,9 @@ TableCreate:
             SB.AppendLine("KEY `opindex11` (`op_h_eymd`)")
         End If
         SB.AppendLine(") ")
+        SQL = SB.ToString
         _dbEngineService.AppendEngineQuery(SQL)
-        DB_EXECUTE(myCon, SB.ToString, dbName)
+        DB_EXECUTE(myCon, SQL, dbName)
     End Sub
     ''' <summary>
     ''' Creates the surgery code list, keyed by (ob_gubun, ob_code), and fills it with default rows,
