@@ -453,8 +453,8 @@ Partial Public Class clsConnection
                 DB_EXECUTE(myCon, Str, DbName)
             End If
 
-            ' The ALTER below runs whenever FieldExist reports no field named hbc_.
-            If Not FieldExist(DbName, tbName, "hbc_") Then
+            ' The ALTER below runs whenever FieldExist reports no field named hbc_setting.
+            If Not FieldExist(DbName, tbName, "hbc_setting") Then
                 ' Dropping the old key and adding the new one happen in a single statement. All
                 ' existing rows receive hbc_setting '1' and hbc_port '3106', so the new key
                 ' succeeds only if (hbc_databasename, hbc_tablename, hbc_weekday) is already
