@@ -290,6 +290,12 @@ CREATE TABLE `{tbName}` (
         If _dataTable Is Nothing Then Return
 
         If _dataTable.Select($"데이터베이스 = '{DbName}' AND 테이블명 = '{tbName}'").Length > 0 Then
+            If Not FieldTypeExist(DbName, tbName, "il_suname", "VARCHAR(20)") Then
+                sQ = $"
+                ALTER TABLE {tbName}
+                MODIFY COLUMN il_suname VARCHAR(20) NOT NULL COMMENT '수진자명'"
+                DB_EXECUTE(myCon, sQ, DbName)
+            End If
             Exit Sub
         End If
 
@@ -298,7 +304,7 @@ CREATE TABLE `{tbName}` (
  il_auto BIGINT NOT NULL AUTO_INCREMENT,
  il_saup VARCHAR(2) NOT NULL COMMENT '사업자 코드',
  il_chart VARCHAR(8) NOT NULL COMMENT '차트번호',
- il_suname VARCHAR(8) NOT NULL COMMENT '수진자명',
+ il_suname VARCHAR(20) NOT NULL COMMENT '수진자명',
  il_sex VARCHAR(1) NOT NULL COMMENT '성별',
  il_age int NOT NULL COMMENT '나이',
  il_yuhyung VARCHAR(2) NOT NULL COMMENT '유형코드',
