@@ -28,7 +28,7 @@ Partial Public Class clsConnection
                 DB_EXECUTE(myCon, sql, dbName)
             End If
 
-            If Not FieldExist(dbName, tbName, "srl_sendnumber") Then
+            If Not FieldExist(dbName, tbName, "srl_sndnumber") Then
                 sql = " ALTER TABLE " & tbName & " "
                 sql &= " ADD srl_sndnumber VARCHAR(20) NOT NULL, "
                 sql &= " ADD srl_snduser VARCHAR(20) NOT NULL,"
