@@ -329,7 +329,7 @@ Index goindex01(go_ejauto)) ", tbName, [lib].GetField, [lib].GetPrimary)
                 Strsql = " ALTER TABLE " & tbName & " "
                 Strsql &= " ADD go_dc VARCHAR(1) NOT NULL DEFAULT '0' AFTER go_update, "
                 Strsql &= " ADD go_dcuser VARCHAR(20) NOT NULL DEFAULT '' AFTER go_dc, "
-                Strsql &= " ADD go_dcdate VARCHAR(14) NOT NULL DEFAULT '' AFTER go_dcuser "
+                Strsql &= " ADD go_dcdate VARCHAR(20) NOT NULL DEFAULT '' AFTER go_dcuser "
                 Call DB_EXECUTE(myCon, Strsql, dbName)
             End If
             ' go_eiauto is NOT NULL with no default, so rows already present receive 0 until they
