@@ -166,8 +166,8 @@ gq_update DATETIME COMMENT '수정일',
         Dim logEG = New Logs("eg", isLogs)
 
         ' Measurement columns are NOT NULL with no DEFAULT, so inserts must supply them.
-        ' DECIMAL(4,1) holds at most 999.9, DECIMAL(3,1) at most 99.9 (waist, hemoglobin), and
-        ' DECIMAL(2,1) at most 9.9 (vision). For example, a waist of 100.0 does not fit.
+        ' DECIMAL(4,1) holds at most 999.9, DECIMAL(3,1) at most 99.9 (hemoglobin), and
+        ' DECIMAL(2,1) at most 9.9 (vision). For example, a hemoglobin of 100.0 does not fit.
         ' eg_p_anormal defaults to '1' while the other judgement flags default to '0'. Here
         ' GetPrimary follows the comma after eg_update on the same line.
         sQuery = $" 
@@ -183,7 +183,7 @@ eg_a_vision_status VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '시력 교정 여부
 eg_a_lhearing VARCHAR(1) NOT NULL DEFAULT '' COMMENT '좌측 청력',
 eg_a_rhearing VARCHAR(1) NOT NULL DEFAULT '' COMMENT '우측 청력',
 eg_a_hearing_status VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '청력 교정 여부',
-eg_a_waist DECIMAL(3,1) NOT NULL COMMENT '허리 둘레',
+eg_a_waist DECIMAL(4,1) NOT NULL COMMENT '허리 둘레',
 eg_a_bmi DECIMAL(4,1) NOT NULL COMMENT '체질량 지수',
 eg_a_pressure_max INT NOT NULL COMMENT '최대 혈압',
 eg_a_pressure_min INT NOT NULL COMMENT '최소 혈압',
