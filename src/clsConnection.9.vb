@@ -65,9 +65,9 @@ CREATE TABLE IF NOT EXISTS {0}.{1}
 
             DB_EXECUTE(myCon, strQuery, DbName)
         Else
-            If FieldTypeExist(DbName, tbName, "jk_kormyung", "VARCHAR(200)") = False Then
+            If FieldTypeExist(DbName, tbName, "jk_kormyung", "VARCHAR(255)") = False Then
                 strQuery = " ALTER TABLE " & tbName & " "
-                strQuery &= " MODIFY jk_kormyung VARCHAR(200) DEFAULT '' "
+                strQuery &= " MODIFY jk_kormyung VARCHAR(255) DEFAULT '' "
                 Call DB_EXECUTE(myCon, strQuery, DbName)
             End If
             ' AFTER ys_yewe puts the column where the CREATE above has it.
@@ -519,7 +519,7 @@ INDEX id_index(user_id)", l.NonAutoPrimaryKeyText),
             ' final order is therefore user_jungji, user_part, user_sign, user_signpath, which
             ' matches the CREATE. user_part also gates the authnew change below.
             If FieldExist(DbName, tbName, "user_part") = False Then
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " ADD user_signpath VARCHAR(255) DEFAULT ' ' AFTER user_name, "
                 strQuery &= " ADD user_sign MEDIUMBLOB AFTER user_name, "
                 strQuery &= " ADD user_part VARCHAR(30) DEFAULT ' ' AFTER user_name, "
@@ -535,13 +535,13 @@ INDEX id_index(user_id)", l.NonAutoPrimaryKeyText),
                 strQuery &= " ADD PRIMARY KEY ( auth_user, auth_pro) "
                 Call DB_EXECUTE(myCon, strQuery, DbName)
 
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " MODIFY user_id VARCHAR(20) NOT NULL, "
                 strQuery &= " MODIFY user_name VARCHAR(100) NOT NULL "
                 Call DB_EXECUTE(myCon, strQuery, DbName)
             End If
             If FieldExist(DbName, tbName, "user_indate") = False Then
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " ADD user_indate VARCHAR(20) DEFAULT '', "
                 strQuery &= " ADD user_pwdate VARCHAR(20) DEFAULT '', "
                 strQuery &= " ADD user_etc3 VARCHAR(255) DEFAULT '', "
@@ -550,14 +550,14 @@ INDEX id_index(user_id)", l.NonAutoPrimaryKeyText),
                 Call DB_EXECUTE(myCon, strQuery, DbName)
             End If
             If FieldExist(DbName, tbName, "user_certid") = False Then
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " ADD user_certid VARCHAR(50) DEFAULT '', "
                 strQuery &= " ADD user_certpass VARCHAR(50) DEFAULT '', "
                 strQuery &= " ADD user_certdn TEXT "
                 Call DB_EXECUTE(myCon, strQuery, DbName)
             End If
             If FieldExist(DbName, tbName, "user_certssn") = False Then
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " ADD user_certssn VARCHAR(50) DEFAULT '', "
                 strQuery &= " ADD user_certstatus VARCHAR(10) DEFAULT '', "
                 strQuery &= " ADD user_certsymd VARCHAR(10) DEFAULT '', "
@@ -565,7 +565,7 @@ INDEX id_index(user_id)", l.NonAutoPrimaryKeyText),
                 Call DB_EXECUTE(myCon, strQuery, DbName)
             End If
             If FieldExist(DbName, tbName, "user_certnumber") = False Then
-                strQuery = " ALTER TABLE member "
+                strQuery = " ALTER TABLE " & tbName & " "
                 strQuery &= " ADD user_certnumber VARCHAR(100) DEFAULT '', "
                 strQuery &= " ADD user_certdate VARCHAR(10) DEFAULT '' "
                 Call DB_EXECUTE(myCon, strQuery, DbName)
