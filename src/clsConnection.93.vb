@@ -154,7 +154,7 @@ Partial Public Class clsConnection
                         + "pe_rxchk3 VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '니코틴패치'," + vbCrLf _
                         + "pe_rxchk4 VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '니코틴껌/로젠지'," + vbCrLf _
                         + "pe_rxchk5 VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '기타'," + vbCrLf _
-                        + "pe_rxchk5text VARCHAR(1) NOT NULL DEFAULT '' COMMENT '기타 TEXT'," + vbCrLf _
+                        + "pe_rxchk5text VARCHAR(20) NOT NULL DEFAULT '' COMMENT '기타 TEXT'," + vbCrLf _
                         + "pe_jegongyumu VARCHAR(1) NOT NULL DEFAULT '' COMMENT '제공여부'," + vbCrLf _
                         + "pe_yeongyeyumu VARCHAR(1) NOT NULL DEFAULT '' COMMENT '연계여부'," + vbCrLf _
                         + "pe_gigwanchk1 VARCHAR(1) NOT NULL DEFAULT '0' COMMENT '병원내 금연클리닉'," + vbCrLf _
