@@ -350,18 +350,6 @@ Partial Public Class clsConnection
 
         If _dataTable.Select($"데이터베이스 = '{DbName}' AND 테이블명 = '{tbName}'").Length = 0 Then
         Else
-            ' jd_chojae1 is the sentinel for all six columns in this group.
-            If FieldExist(DbName, tbName, "jd_chojae1") = False Then
-                strSQL = $" ALTER TABLE {DbName & "." & tbName} 
-                         ADD jd_chojae1 VARCHAR(2) DEFAULT '' AFTER jd_ddjincomplete, 
-                         ADD jd_etc21 VARCHAR(25) NOT NULL AFTER jd_chojae1,
-                         ADD jd_etc22 VARCHAR(25) NOT NULL AFTER jd_etc21,
-                         ADD jd_etc23 VARCHAR(25) NOT NULL AFTER jd_etc22,
-                         ADD jd_etc24 VARCHAR(25) NOT NULL AFTER jd_etc23,
-                         ADD jd_etc25 VARCHAR(25) NOT NULL AFTER jd_etc24 "
-                DB_EXECUTE(myCon, strSQL, DbName)
-            End If
-
             ' jd_indate is tested even though jd_med comes first in the list, since the whole
             ' group is added at once.
             If FieldExist(DbName, tbName, "jd_indate") = False Then
@@ -440,6 +428,18 @@ Partial Public Class clsConnection
                 strSQL += " ADD COLUMN jd_ddnonftf VARCHAR(1) NOT NULL AFTER jd_etc20, "
                 strSQL += " ADD COLUMN jd_ddpay VARCHAR(20) NOT NULL, "
                 strSQL += " ADD COLUMN jd_ddjincomplete VARCHAR(1) NOT NULL "
+                DB_EXECUTE(myCon, strSQL, DbName)
+            End If
+
+            ' jd_chojae1 is the sentinel for all six columns in this group.
+            If FieldExist(DbName, tbName, "jd_chojae1") = False Then
+                strSQL = $" ALTER TABLE {DbName & "." & tbName} 
+                         ADD jd_chojae1 VARCHAR(2) DEFAULT '' AFTER jd_ddjincomplete, 
+                         ADD jd_etc21 VARCHAR(25) NOT NULL AFTER jd_chojae1,
+                         ADD jd_etc22 VARCHAR(25) NOT NULL AFTER jd_etc21,
+                         ADD jd_etc23 VARCHAR(25) NOT NULL AFTER jd_etc22,
+                         ADD jd_etc24 VARCHAR(25) NOT NULL AFTER jd_etc23,
+                         ADD jd_etc25 VARCHAR(25) NOT NULL AFTER jd_etc24 "
                 DB_EXECUTE(myCon, strSQL, DbName)
             End If
 
