@@ -326,7 +326,7 @@ Partial Public Class clsConnection
         stQuery &= " hdl_hcvab VARCHAR(1) NOT NULL, "
         stQuery &= " hdl_hcvab_month VARCHAR(12) NOT NULL, "
         stQuery &= " hdl_ekg VARCHAR(1) NOT NULL, "
-        stQuery &= " hdl_ekg_month VARCHAR(1) NOT NULL, "
+        stQuery &= " hdl_ekg_month VARCHAR(12) NOT NULL, "
         stQuery &= " hdl_1_hdrug VARCHAR(1) NOT NULL, "
         stQuery &= " hdl_1_hdrug_date VARCHAR(8) NOT NULL, "
         stQuery &= " hdl_2_hdrug VARCHAR(1) NOT NULL, "
