@@ -534,6 +534,11 @@ Partial Public Class clsConnection
         If DR.Length = 0 Then
             ''NOT OK
         Else
+            If Not FieldTypeExist(DbName, tbName, "ns_jumin", "VARCHAR(48)") Then
+                SQL = " ALTER TABLE " & DbName & "." & tbName & " "
+                SQL = SQL & " MODIFY ns_jumin VARCHAR(48) DEFAULT '' "
+                DB_EXECUTE(myCon, SQL, DbName)
+            End If
             Exit Sub
         End If
 
@@ -555,8 +560,8 @@ Partial Public Class clsConnection
         SQL = SQL & " ns_bscode VARCHAR(9) DEFAULT '', "
         SQL = SQL & " ns_jinchal VARCHAR(2) DEFAULT '', "
         SQL = SQL & " ns_suname VARCHAR(50) DEFAULT '', "
-        ' This is 13 characters, narrower than the 48 in the note table.
-        SQL = SQL & " ns_jumin VARCHAR(13) DEFAULT '', "
+        ' As in the note table, this is 48 characters.
+        SQL = SQL & " ns_jumin VARCHAR(48) DEFAULT '', "
         SQL = SQL & " ns_nurse VARCHAR(10) DEFAULT '', "
         SQL = SQL & " ns_weymd VARCHAR(8) DEFAULT '', "
         SQL = SQL & " ns_neyong1 TEXT, "
