@@ -8,6 +8,11 @@ Public Class ConnectionTests
         Assert.True(cls.Connection("4", "127.0.0.1", "cs2002", Port:=port, tappPath:=Db.ProgramDir))
         Assert.Equal("3317", port)
         Assert.Equal(ConnectionState.Open, cls.Connection2.State)
+
+        ' Connector "2" opens the same server on the database named, in lower case.
+        Dim second As New syviRex.clsConnection()
+        Assert.True(second.Connection("2", "127.0.0.1", "MYSQL", tappPath:=Db.ProgramDir))
+        Assert.Equal("mysql", second.Connection2.Database)
     End Sub
 
     <Fact>

@@ -10,6 +10,10 @@ Public Class CreatorTests
         cls.TablesSchema_SetDataTable(cls.Connection2, "cs2002", {"bh"})
         cls.BhCreate(cls.Connection2, "cs2002", "bh")
         Assert.Contains("bh_chymd", Db.Columns(cls, "cs2002", "bh"))
+        ' A fresh bh already has bh_enctype, so bh_pibojumin keeps an encrypted number whole.
+        Dim encrypted As New String("x"c, 48)
+        Execute(cls, "cs2002", "INSERT INTO bh (bh_chart, bh_chymd, bh_yuhyung, bh_pibojumin) VALUES ('A', '20240101', '00', '" & encrypted & "')")
+        Assert.Equal({encrypted}, Db.Rows(cls, "cs2002", "SELECT bh_pibojumin FROM bh"))
     End Sub
 
     <Fact>
@@ -71,11 +75,11 @@ Public Class CreatorTests
         Db.Fresh(cls, "cs2002")
         Execute(cls, "cs2002", "CREATE TABLE snbaseinfo (sinfo_itauto BIGINT NOT NULL, sinfo_chart VARCHAR(8) NOT NULL, sinfo_ibymd VARCHAR(8) NOT NULL, sinfo_ymd VARCHAR(8) NOT NULL, sinfo_dccareper INTEGER NOT NULL, " &
                 "PRIMARY KEY (sinfo_itauto, sinfo_chart, sinfo_ibymd, sinfo_ymd))")
-        Execute(cls, "cs2002", "INSERT INTO snbaseinfo VALUES (7, 'C', '20240101', '20240101', 0), (7, 'C', '20240101', '20240301', 0), (7, 'C', '20240101', '20240501', 0)")
+        Execute(cls, "cs2002", "INSERT INTO snbaseinfo VALUES (7, 'C', '20240101', '20240101', 0), (7, 'C', '20240101', '20240301', 0), (7, 'C', '20240101', '20240501', 0), (7, 'C', '20230101', '20240201', 0)")
 
         Db.Create(cls, "cs2002", "snbaseinfo")
 
-        Assert.Equal({"20240101|20240229", "20240301|20240430", "20240501|99991231"},
+        Assert.Equal({"20240101|20240229", "20240201|99991231", "20240301|20240430", "20240501|99991231"},
                      Db.Rows(cls, "cs2002", "SELECT sinfo_ymd, sinfo_lastymd FROM snbaseinfo ORDER BY sinfo_ymd"))
     End Sub
 
