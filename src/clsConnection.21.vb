@@ -110,7 +110,7 @@ Partial Public Class clsConnection
         strSql = strSql & " ibwhakin_ymd VARCHAR(8) DEFAULT '', "
         strSql = strSql & " ibwhakin_saupkiho VARCHAR(2) DEFAULT '', "
         strSql = strSql & " ibwhakin_suname VARCHAR(50) DEFAULT '', "
-        strSql = strSql & " ibwhakin_sujumin VARCHAR(13) DEFAULT '', "
+        strSql = strSql & " ibwhakin_sujumin VARCHAR(48) DEFAULT '', "
         strSql = strSql & " ibwhakin_sutel VARCHAR(15) DEFAULT '', "
         strSql = strSql & " ibwhakin_supost VARCHAR(6) DEFAULT '', "
         strSql = strSql & " ibwhakin_subunji VARCHAR(100) DEFAULT '', "
@@ -138,6 +138,7 @@ Partial Public Class clsConnection
         strSql = strSql & " ibwhakin_skcode8 VARCHAR(10) DEFAULT '', "
         strSql = strSql & " ibwhakin_skcode9 VARCHAR(10) DEFAULT '', "
         strSql = strSql & " ibwhakin_skcode10 VARCHAR(10) DEFAULT '', "
+        strSql = strSql & " ibwhakin_enctype VARCHAR(1) DEFAULT 'Y', "
         strSql = strSql & " PRIMARY KEY ( ibwhakin_num ), "
         strSql = strSql & " INDEX name ( ibwhakin_num, ibwhakin_chartnum )) "
 

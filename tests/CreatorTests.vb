@@ -14,6 +14,10 @@ Public Class CreatorTests
         Dim encrypted As New String("x"c, 48)
         Execute(cls, "cs2002", "INSERT INTO bh (bh_chart, bh_chymd, bh_yuhyung, bh_pibojumin) VALUES ('A', '20240101', '00', '" & encrypted & "')")
         Assert.Equal({encrypted}, Db.Rows(cls, "cs2002", "SELECT bh_pibojumin FROM bh"))
+        ' So does a fresh ibwhakin, with the ibwhakin_enctype its upgrade adds.
+        Db.Create(cls, "cs2002", "ibwhakin")
+        Execute(cls, "cs2002", "INSERT INTO ibwhakin (ibwhakin_num, ibwhakin_sujumin, ibwhakin_enctype) VALUES ('1', '" & encrypted & "', 'Y')")
+        Assert.Equal({encrypted}, Db.Rows(cls, "cs2002", "SELECT ibwhakin_sujumin FROM ibwhakin"))
     End Sub
 
     <Fact>
